@@ -1,0 +1,83 @@
+using System;
+using System.Web;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.Windows.Forms;
+
+namespace Snap
+{
+	public class WebPageBitmap
+	{
+		private WebBrowser MyBrowser;
+		private string URL;
+		private int Height;
+		private int Width;
+		public WebPageBitmap(string url,int width, int height)
+		{
+			URL = url;
+			Width = width;
+			Height = height;
+			
+			MyBrowser = new WebBrowser();
+			MyBrowser.ScrollBarsEnabled = false;
+			
+			//set the browser size
+			MyBrowser.Size = new Size(Width,Height);
+			
+		}//end of constructor
+
+		//this loads the webpage
+		public void GetIt()
+		{
+			Uri address;
+			if (!Uri.TryCreate(URL, UriKind.Absolute, out address) ||
+				(address.Scheme != Uri.UriSchemeHttp && address.Scheme != Uri.UriSchemeHttps))
+			{
+				throw new ArgumentException("Only http and https web addresses can be loaded.");
+			}
+			MyBrowser.Navigate(address);
+			//wait until the page is done loading
+			while(MyBrowser.ReadyState !=  WebBrowserReadyState.Complete)
+			{Application.DoEvents();}
+		}//end of GetIt method
+
+		//this returns it
+		public Bitmap DrawBitmap(int theight, int twidth)
+		{			
+			//create bitmap
+			Bitmap bmp = new Bitmap(Width,Height);
+			Rectangle DrawRect = new Rectangle(0, 0, Width, Height);
+			MyBrowser.DrawToBitmap(bmp,DrawRect);
+			
+			System.Drawing.Image img = (System.Drawing.Image)bmp;
+			
+			Bitmap bmp2 = new Bitmap(twidth, theight, img.PixelFormat);
+			Graphics gr = Graphics.FromImage(bmp2);
+			gr.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighSpeed;
+			gr.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighSpeed;
+			gr.InterpolationMode=System.Drawing.Drawing2D.InterpolationMode.HighQualityBilinear;
+
+			Rectangle sr = new Rectangle(0, 0, twidth, theight);
+			gr.DrawImage(img, sr);
+
+			try
+			{
+				return bmp2;
+			} 
+			catch 
+			{return null;}
+			finally 
+			{
+				//dispose!
+				img.Dispose();
+				img = null;
+				MyBrowser.Dispose();
+				MyBrowser = null;}
+		}
+
+
+	}//end of class
+
+}//end of namespace
