@@ -5,7 +5,7 @@ Imports VB = Microsoft.VisualBasic
 Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 
 Namespace Snap
-Partial Public Class SnapOK
+Partial Friend Class SnapOK
     Inherits System.Windows.Forms.Form
 
     Dim MyDirPath As String

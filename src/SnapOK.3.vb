@@ -42,8 +42,8 @@ Partial Friend Class SnapOK
 							Shell("Notepad.exe """ & Dir1.Path & "\appoggio\" & Stringa & """", 1)
 						Else
 							MsgBox("File vuoto", MsgBoxStyle.Information)
-							Trovato = True
 						End If
+						Trovato = True
 					End If
 				End If
 				If Trovato = False Then

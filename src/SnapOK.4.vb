@@ -91,7 +91,7 @@ ProssimoElemento:
                         PrintLine(2, VB.Space(Val(TextBox2.Text)) & Stringa & "  ..  (2)   ")
                     End If
                     MultiRiga = Val(TextBox2.Text)
-                ElseIf Mid(Trim(Stringa), 1, 3) = "<!--" Then
+                ElseIf Mid(Trim(Stringa), 1, 4) = "<!--" Then
                     If Not TestNumeri.Checked Then
                         PrintLine(2, VB.Space(Val(TextBox3.Text)) & Stringa)
                     Else
@@ -146,7 +146,7 @@ ProssimoElemento:
                             PrintLine(2, VB.Space(Val(TextBox11.Text)) & Stringa & "  ..  (11)     ")
                         End If
                         MultiRiga = Val(TextBox11.Text)
-                    ElseIf Mid(Trim(LCase(Stringa)), 1, 4) = "<!--" Or Mid(Trim(LCase(Stringa)), 1, 4) = "-->" Then
+                    ElseIf Mid(Trim(LCase(Stringa)), 1, 4) = "<!--" Or Mid(Trim(LCase(Stringa)), 1, 3) = "-->" Then
                         If Not TestNumeri.Checked Then
                             PrintLine(2, VB.Space(Val(TextBox12.Text)) & Stringa)
                         Else
@@ -240,7 +240,7 @@ fine:
 
             FileClose(2)
             FileClose(1)
-            Shell("Notepad.exe " & Dir1.Path & "\" & File1Leggi.Items(File1Leggi.SelectedIndex) & "NEW.txt", AppWinStyle.NormalFocus)
+            Shell("Notepad.exe " & Dir1.Path & "\" & File1.Items.Item(IndiceFile) & "NEW.txt", AppWinStyle.NormalFocus)
 ProssimoFile:
         Next IndiceFile
         Progress.Value = 0

@@ -1,6 +1,22 @@
 Namespace Snap
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class SnapOK
     Inherits System.Windows.Forms.Form
+
+    'Form esegue l'override del metodo Dispose per pulire l'elenco dei componenti.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Richiesto da Progettazione Windows Form
+    Private components As System.ComponentModel.IContainer
 
     'NOTA: la procedura che segue è richiesta da вДК Windows Form Designer
     'Si può modificare utilizzando вДК Windows Form Designer.  
@@ -1017,5 +1033,55 @@ Partial Class SnapOK
         Me.PerformLayout()
 
     End Sub
+    Friend ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend Label23 As System.Windows.Forms.Label
+    Friend Label22 As System.Windows.Forms.Label
+    Friend Label21 As System.Windows.Forms.Label
+    Friend Label20 As System.Windows.Forms.Label
+    Friend Label19 As System.Windows.Forms.Label
+    Friend Label18 As System.Windows.Forms.Label
+    Friend Label17 As System.Windows.Forms.Label
+    Friend Label16 As System.Windows.Forms.Label
+    Friend Label15 As System.Windows.Forms.Label
+    Friend Label14 As System.Windows.Forms.Label
+    Friend Label13 As System.Windows.Forms.Label
+    Friend Label12 As System.Windows.Forms.Label
+    Friend Label11 As System.Windows.Forms.Label
+    Friend Label9 As System.Windows.Forms.Label
+    Friend Label8 As System.Windows.Forms.Label
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend MainMenu1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents ParametriDiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IdentazioneHTMLToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuend As System.Windows.Forms.ToolStripMenuItem
+    Friend MnuHelpHtml As System.Windows.Forms.ToolStripMenuItem
+    Friend Picture4 As System.Windows.Forms.PictureBox
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend File1OLD As Microsoft.VisualBasic.Compatibility.VB6.FileListBox
+    Friend Frame2 As System.Windows.Forms.GroupBox
+    Friend _Option1_0 As System.Windows.Forms.RadioButton
+    Friend _Option1_4 As System.Windows.Forms.RadioButton
+    Friend _Option1_3 As System.Windows.Forms.RadioButton
+    Friend _Option1_2 As System.Windows.Forms.RadioButton
+    Friend _Option1_1 As System.Windows.Forms.RadioButton
+    Friend Label1 As Microsoft.VisualBasic.Compatibility.VB6.LabelArray
+    Friend Option1 As Microsoft.VisualBasic.Compatibility.VB6.RadioButtonArray
+    Friend SSTab1 As System.Windows.Forms.TabControl
+    Friend _SSTab1_TabPage0 As System.Windows.Forms.TabPage
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend Label4 As System.Windows.Forms.Label
+    Friend CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend Label2 As System.Windows.Forms.Label
+    Friend Label6 As System.Windows.Forms.Label
+    Friend Label10 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend Label31 As System.Windows.Forms.Label
+    Friend Label3 As System.Windows.Forms.Label
+    Friend Label24 As System.Windows.Forms.Label
+    Friend Progress As AxComctlLib.AxProgressBar
 End Class
 End Namespace
