@@ -339,7 +339,7 @@ Err_Trap:            ' Error-handling routine.
                     ' Removing "/" also drops any forward slashes inside the included path.
                     Riga = Replace(Riga, "/", "")
                     Riga = Replace(Riga, "<Compile Include=", "")
-                    File1.Items.Add(Riga)
+                    File1.Items.Add(Trim(Riga))
                     Trovato = True
                 End If
             End If

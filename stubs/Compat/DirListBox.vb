@@ -9,6 +9,7 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Private CurrentPath As String = Environment.CurrentDirectory
         Private Filling As Boolean
+        Private Opening As String
 
         Public Sub New()
             Fill()
@@ -71,7 +72,18 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Protected Overrides Sub OnDoubleClick(ByVal e As EventArgs)
             MyBase.OnDoubleClick(e)
-            If SelectedItem IsNot Nothing Then Path = DirectCast(SelectedItem, FolderEntry).FullPath
+            If SelectedItem IsNot Nothing Then Opening = DirectCast(SelectedItem, FolderEntry).FullPath
+        End Sub
+
+        ''' <summary>
+        ''' Mono's list raises DoubleClick from its mouse-up handling and then takes the same mouse-up
+        ''' as an item click; the folder opens once that is over, so Change comes last.
+        ''' </summary>
+        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            Dim Folder As String = Opening
+            Opening = Nothing
+            If Folder IsNot Nothing Then Path = Folder
         End Sub
 
         ''' <summary>One folder of the list, shown by its name, indented by its depth.</summary>

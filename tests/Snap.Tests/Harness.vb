@@ -65,8 +65,8 @@ Friend Class Harness
     End Function
 
     ''' <summary>Raises a control's event as the mouse does, e.g. Raise(List, "OnDoubleClick").</summary>
-    Public Shared Sub Raise(ByVal Target As Control, ByVal Handler As String)
-        GetType(Control).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+    Public Shared Sub Raise(ByVal Target As Control, ByVal Handler As String, Optional ByVal Args As EventArgs = Nothing)
+        GetType(Control).GetMethod(Handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {If(Args, EventArgs.Empty)})
     End Sub
 
     Private Sub AnswerBoxes()

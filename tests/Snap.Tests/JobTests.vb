@@ -35,14 +35,19 @@ Public Class JobTests
     <Fact>
     Public Sub OpeningAFolderListsItsFilesAndSavesIt()
         Work.Write("sub/a.vbp", "") : Work.Write("sub/b.HTML", "") : Work.Write("sub/c.txt", "") : Work.Write("sub/d.vb", "")
+        Work.Write("sub/e.vbproj", "")
         Dim Form = Work.Open()
         Form.File1.Items.Add("old.asp")
 
-        Form.Dir1.SelectedIndex = Form.Dir1.Items.Count - 1
-        Harness.Raise(Form.Dir1, "OnDoubleClick")
+        Dim Spot = Form.Dir1.GetItemRectangle(Form.Dir1.Items.Count - 1)
+        For Each Clicks As Integer In {1, 2}
+            Dim Mouse As New MouseEventArgs(MouseButtons.Left, Clicks, Spot.X + 5, Spot.Y + 5, 0)
+            Harness.Raise(Form.Dir1, "OnMouseDown", Mouse)
+            Harness.Raise(Form.Dir1, "OnMouseUp", Mouse)
+        Next
 
         Assert.Equal(Path.Combine(Work.Folder, "sub"), Form.Dir1.Path)
-        Assert.Equal({"a.vbp", "b.HTML", "c.txt"}, Form.File1Leggi.Items.Cast(Of String))
+        Assert.Equal({"a.vbp", "b.HTML", "c.txt", "e.vbproj"}, Form.File1Leggi.Items.Cast(Of String))
         Assert.Empty(Form.File1.Items)
         Assert.Equal(Path.Combine(Work.Folder, "sub"), File.ReadAllLines(Path.Combine(Harness.ProgramFolder, "INI", "Defaultdir.INI"))(0))
     End Sub

@@ -72,16 +72,20 @@ Public Class RuleTests
     Public Sub AVbprojListsItsCodeFilesAndAnyOtherFileItself()
         Dim Form = Work.Open("app.vbproj", Join({"<Project>", "  <ItemGroup>", "    <Compile Include=""Main.vb"">",
             "    <Compile Include=""Main.Designer.vb"">", "    <Compile Include=""My Project\AssemblyInfo.vb"" />",
-            "    <Compile Include=""Tools.vb"" />", "  </ItemGroup>", "</Project>"}, vbCrLf), "page.htm", "<p>Form=x</p>")
+            "    <Compile Include=""Tools.vb"" />", "  </ItemGroup>", "</Project>"}, vbCrLf), "page.htm", "<p>Form=x</p>",
+            "Main.vb", "Dim a", "Tools.vb", "Dim b")
 
         Form.File1Leggi.SelectedIndex = 0
         Harness.Raise(Form.File1Leggi, "OnClick")
-        Assert.Equal({"Main.vb", "Tools.vb"}, Work.Entries().Select(Function(Entry) Trim(Entry)))
+        Assert.Equal({"Main.vb", "Tools.vb"}, Work.Entries())
         Form.File1Leggi.SelectedIndex = 1
         Harness.Raise(Form.File1Leggi, "OnClick")
 
-        Assert.Equal({"Main.vb", "page.htm", "Tools.vb"}, Work.Entries().Select(Function(Entry) Trim(Entry)))
+        Assert.Equal({"Main.vb", "page.htm", "Tools.vb"}, Work.Entries())
         Assert.Equal(3, Form.File1.SelectedItems.Count)
+        Form.Button2.PerformClick()
+        Assert.Equal({Space(5) & "Dim b"}, Work.Lines("Tools.vbNEW.txt"))
+        Assert.Equal(3, Work.NotepadGot(3).Length)
     End Sub
 
     <Fact>
