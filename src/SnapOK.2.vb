@@ -73,7 +73,7 @@ Partial Friend Class SnapOK
         PrintLine(2, "<div align=""center""><center>")
 
         Var1 = ""
-        Var2 = ""
+        Var2 = "0"
         Termini = ""
         FormH = ""
         Maxi1 = ""
@@ -84,27 +84,22 @@ Partial Friend Class SnapOK
 				H = H + 1
 			End If
 		Next
-		' One selected item gives H = 2, which sends it to the Else branch with Var1 = 1 and Var2
-		' = 2, so the item fills the first column alone.
-		If H > 0 Then H = H + 1   ' Perchè parte da 0 ...
 		If H >= 3 Then
 			Var1 = CStr(Int(H / 3))
 			Var2 = CStr(Int(H / 3))
 			Var4 = Int(H / 3)
-			' Var1 & Var2 joins the digits as text before CDbl, so with H = 9 this subtracts 33 +
-			' 3 and leaves H = -27.
-			H = H - ((CDbl(Var1 & Var2)) + Var4)
-			If H > 0 And H = 1 Then ' Resto 2 ...'
+			' What is left over after three equal columns: with H = 8 this leaves 2.
+			H = H - (CDbl(Var1) + CDbl(Var2) + Var4)
+			If H > 0 And H = 1 Then ' Resto 1 ...
 				Var1 = CDbl(Var1) + 1
 			Else
-				If H > 0 And H = 2 Then ' ... Resto 1 ...
+				If H > 0 And H = 2 Then ' ... Resto 2 ...
 					Var1 = CDbl(Var1) + 1
 					Var2 = CDbl(Var2) + 1
 				End If
 			End If
-			' Var2 becomes the digits of Var1 followed by those of Var2, e.g. "2" and "2" give
-			' "22", and that number is the last J placed in the second column.
-			Var2 = Var1 & Var2
+			' Var2 becomes the last J placed in the second column, e.g. 3 and 3 give 6.
+			Var2 = CDbl(Var1) + CDbl(Var2)
 		Else    '   H a distribuzione nei cicli per voci ...
             If H = 2 Then
                 Var1 = 1
@@ -302,11 +297,13 @@ Err_Trap:            ' Error-handling routine.
 
         VoceForm = ""
         Riga = ""
-        ' A file already in the list only beeps; it is still read and its entries added again.
+        ' A click on the list with no file chosen reads nothing.
+        If File1Leggi.SelectedIndex < 0 Then Exit Sub
+        ' A file already in the list only beeps; it is not read again.
         For I = 0 To File1.Items.Count - 1
             If File1Leggi.Items(File1Leggi.SelectedIndex) = File1.Items(I) Then
                 Beep()
-                Exit For
+                Exit Sub
             End If
         Next
         FileOpen(1, Dir1.Path & "\" & File1Leggi.Items(File1Leggi.SelectedIndex), OpenMode.Input)
@@ -373,7 +370,7 @@ Avanti:
             If Not Dir(Stringa, FileAttribute.Directory) = "" Then
                 Dir1.Path = Stringa
                 File1Leggi.Path = Dir1.Path
-                File1Leggi.Pattern = "*.asp;*.html;*.htm"
+                File1Leggi.Pattern = "*.vbp;*.asp;*.html;*.htm;*.vbproj;*.txt"
                 File1Leggi.Refresh()
 
 

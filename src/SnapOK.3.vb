@@ -18,8 +18,8 @@ Partial Friend Class SnapOK
 			
 			If File1.GetSelected(I) = True Then
 				' Example: "abc1.dat" has its dot at 5, so 5-2=3 characters give "abc.log",
-				' dropping the character before the dot.
-				a = InStr(File1.Items.Item(I), ".") ''Mettere la posizione d'inizio del punto tolgo 2 caratteri 
+				' dropping the character before the dot; a name with no dot is taken as ending in one.
+				a = InStr(File1.Items.Item(I) & ".", ".") ''Mettere la posizione d'inizio del punto tolgo 2 caratteri 
 				Stringa = LCase(Mid(File1.Items.Item(I), 1, a - 2)) & ".log"
 				Trovato = False
 				''Prima leva due caratteri quindi trova il file
@@ -33,7 +33,7 @@ Partial Friend Class SnapOK
 					End If
 					Trovato = True
 				Else
-					a = InStr(File1.Items.Item(I), ".") ''Mettere la posizione d'inizio del punto tolgo 1 caratteri 
+					a = InStr(File1.Items.Item(I) & ".", ".") ''Mettere la posizione d'inizio del punto tolgo 1 caratteri 
 					' The second try keeps the whole base name: "abc1.dat" gives "abc1.log".
 					Stringa = LCase(Mid(File1.Items.Item(I), 1, a - 1)) & ".log"
 					''se non trova nulla prova a togliere un carattere 
@@ -60,7 +60,7 @@ Partial Friend Class SnapOK
 		' selected one.
 		If Trovato = False Then MsgBox("Dal menu UTILITY seleziona il primo o secondo menu" & vbCrLf & " per creare prima il file", MsgBoxStyle.Critical, "File non generato ancora ...")
 		
-		ProgressBar1.Visible = True
+		ProgressBar1.Visible = False
 		ProgressBar1.Value = 0
 	End Sub
 End Class

@@ -13,6 +13,8 @@ Partial Friend Class SnapOK
         ' Any error, such as a negative width from Space, shows its message and then runs the next
         ' statement, so the file loop continues.
         On Error GoTo Errore
+        ' The button waits until this run has finished, so a second click cannot start another.
+        Button2.Enabled = False
         Progress.Visible = True
         Progress.Value = 0
         Progress.Max = File1.Items.Count + 2
@@ -39,7 +41,10 @@ Partial Friend Class SnapOK
             Me.Text = Dir1.Path & "\" & (File1.Items.Item(IndiceFile)) & " ....in lavorazione "
 
 
+            ' A file that cannot be opened shows its message and is skipped.
+            On Error GoTo NonAperto
             FileOpen(1, Dir1.Path & "\" & (File1.Items.Item(IndiceFile)), OpenMode.Input, , , adDefault)
+            On Error GoTo Errore
             ' The copy is the input name plus "NEW.txt", so "page.asp" becomes "page.aspNEW.txt";
             ' Output mode overwrites an earlier copy.
             FileOpen(2, Dir1.Path & "\" & (File1.Items.Item(IndiceFile)) & "NEW.txt", OpenMode.Output, , , adDefault)
@@ -49,11 +54,10 @@ Partial Friend Class SnapOK
             Do While Not EOF(1)
 ProssimoElemento:
                 Application.DoEvents()
-                ' k rises before the EOF check, so a pass that only finds end of file is counted
-                ' in the footer total too.
-                k = k + 1
+                ' k counts the lines read, for the footer total.
                 If Not EOF(1) Then
                     Stringa = LineInput(1)
+                    k = k + 1
                     Stringa = Trim(Stringa)
                     ' Script delimiter lines are written at TextBox1's width and followed by an
                     ' extra blank line.
@@ -124,9 +128,9 @@ ProssimoElemento:
                     ' MultiRiga, so later fallback lines keep the earlier width.
                     If Mid(LCase(Stringa), 1, 4) = "case" Or Mid(LCase(Stringa), 1, 3) = "dim" Or Mid(LCase(Stringa), 1, 2) = "do" Or Mid(LCase(Stringa), 1, 4) = "else" Or Mid(LCase(Stringa), 1, 7) = "else if" Or Mid(LCase(Stringa), 1, 12) = "end function" Or Mid(LCase(Stringa), 1, 6) = "end if" Or Mid(LCase(Stringa), 1, 7) = "end sub" Or Mid(LCase(Stringa), 1, 3) = "for" Or Mid(LCase(Stringa), 1, 8) = "function" Or Mid(LCase(Stringa), 1, 2) = "if" Or Mid(LCase(Stringa), 1, 4) = "loop" Or Mid(LCase(Stringa), 1, 4) = "next" Or Mid(LCase(Stringa), 1, 7) = "private" Or Mid(LCase(Stringa), 1, 6) = "public" Or Mid(LCase(Stringa), 1, 6) = "select" Or Mid(LCase(Stringa), 1, 3) = "sub" Then
                         If TestNumeri.Checked Then
-                            PrintLine(2, VB.Space(TextBox9.Text) & Stringa & "     (9)     ")
+                            PrintLine(2, VB.Space(Val(TextBox9.Text)) & Stringa & "     (9)     ")
                         Else
-                            PrintLine(2, VB.Space(TextBox9.Text) & Stringa)
+                            PrintLine(2, VB.Space(Val(TextBox9.Text)) & Stringa)
                         End If
 
                         '-----fine 9 per vb
@@ -241,10 +245,15 @@ fine:
             FileClose(2)
             FileClose(1)
             Shell("Notepad.exe " & Dir1.Path & "\" & File1.Items.Item(IndiceFile) & "NEW.txt", AppWinStyle.NormalFocus)
+            GoTo ProssimoFile
+NonAperto:
+            MsgBox(Err.Description)
+            Resume ProssimoFile
 ProssimoFile:
         Next IndiceFile
         Progress.Value = 0
         Progress.Visible = False
+        Button2.Enabled = True
 
         Exit Sub
 Errore:

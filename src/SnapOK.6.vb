@@ -10,6 +10,8 @@ Partial Friend Class SnapOK
         ' Any runtime error shows its message and execution resumes at the next statement, so the
         ' remaining lines and files are still processed.
         On Error GoTo errore
+        ' The button waits until this run has finished, so a second click cannot start another.
+        Button4.Enabled = False
         Progress.Visible = True
         Progress.Value = 0
         ' Each file adds one step, so the bar never reaches Max.
@@ -23,7 +25,10 @@ Partial Friend Class SnapOK
             Dim ininizio As Long = 0
             Dim linea As Long
             Me.Text = Dir1.Path & "\" & File1.Items.Item(indiceFile) & " ....in lavorazione "
+            ' A file that cannot be opened shows its message and is skipped.
+            On Error GoTo nonaperto
             FileOpen(1, Dir1.Path & "\" & File1.Items.Item(indiceFile), OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1)
+            On Error GoTo errore
             ' The output name is the input name with "NEW.txt" appended, e.g. "page.asp" becomes
             ' "page.aspNEW.txt".
             FileOpen(2, Dir1.Path & "\" & File1.Items.Item(indiceFile) & "NEW.txt", OpenMode.Output, OpenAccess.Default, OpenShare.Default, -1)
@@ -37,9 +42,10 @@ Partial Friend Class SnapOK
                     Stringa = Trim(Stringa)
                     Stringa = Replace(Stringa, vbTab, "")
                     ' A script block is copied line by line with fixed indent 10, bypassing the
-                    ' other rules, until a line containing "</script>" is found.
+                    ' other rules, until a line containing "</script>", in any case, or the end of
+                    ' the file is found.
                     If Mid(LCase(Stringa), 1, 7) = "<script" Then  ' togliere javascript
-8:                      I = InStr(Stringa, "</script>")
+8:                      I = InStr(LCase(Stringa), "</script>")
                         If I = 0 Then
                             If TestNumeri.Checked Then
                                 PrintLine(2, Space(10) + Trim(Stringa) + "           (9)   ")
@@ -58,6 +64,7 @@ Partial Friend Class SnapOK
                         End If
                         ' Each further script line is read and counted here and then checked again
                         ' for the closing tag.
+                        If EOF(1) Then GoTo 7
                         Stringa = LineInput(1)
                         Stringa = Trim(Stringa)
                         Stringa = Replace(Stringa, vbTab, "")
@@ -175,11 +182,17 @@ Partial Friend Class SnapOK
 
             FileClose(1)
             Shell("Notepad.exe " & Dir1.Path & "\" & File1.Items.Item(indiceFile) & "NEW.txt", AppWinStyle.NormalFocus)
+            GoTo prossimofile
+nonaperto:
+            MsgBox(Err.Description)
+            Resume prossimofile
+prossimofile:
         Next indiceFile
         FileClose(2)
         FileClose(1)
         Progress.Value = 0
         Progress.Visible = False
+        Button4.Enabled = True
         Exit Sub
 errore:
         MsgBox(Err.Description)

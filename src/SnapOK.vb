@@ -28,8 +28,8 @@ Partial Friend Class SnapOK
 	Private Sub MyTagg()
 		MyTag(1, 1) = "<!--" : MyTag(1, 2) = 4
 		' The text ends in ChrW(160), a non-breaking space, not an ordinary space.
-		MyTag(2, 1) = "<!DOCTYPE" & ChrW(160) : MyTag(2, 2) = 11
-		MyTag(3, 1) = "</!DOCTYPE>" & ChrW(160) : MyTag(3, 2) = 13
+		MyTag(2, 1) = "<!DOCTYPE" & ChrW(160) : MyTag(2, 2) = 10
+		MyTag(3, 1) = "</!DOCTYPE>" & ChrW(160) : MyTag(3, 2) = 12
 		MyTag(4, 1) = "</a>" : MyTag(4, 2) = 4
 		MyTag(5, 1) = "</abbr>" : MyTag(5, 2) = 7
 		MyTag(6, 1) = "</acronym>" : MyTag(6, 2) = 10
@@ -281,8 +281,8 @@ Partial Friend Class SnapOK
 		MyTag(250, 1) = "-->" : MyTag(250, 2) = 3
 		
 		' Server-script delimiters sit after the HTML tags and before the code keywords.
-		MyTag(251, 1) = "<%" : MyTag(251, 2) = 3
-		MyTag(252, 1) = "%>" : MyTag(252, 2) = 3
+		MyTag(251, 1) = "<%" : MyTag(251, 2) = 2
+		MyTag(252, 1) = "%>" : MyTag(252, 2) = 2
 		
 		' The code keywords are stored in lower case, and column 2 is left unset for rows 253 to
 		' 267.

@@ -88,7 +88,7 @@ Friend Class Harness
         Return Boxes
     End Function
 
-    ''' <summary>What Notepad was given, one line a start, once Count starts have come and a moment has passed for any more.</summary>
+    ''' <summary>What Notepad was given, one line a start in sorted order, once Count starts have come and a moment has passed for any more.</summary>
     Public Function NotepadGot(ByVal Count As Integer) As String()
         Dim Log As String = Path.Combine(Notepad, "log")
         Dim Waited As Integer = 0
@@ -97,7 +97,7 @@ Friend Class Harness
             Waited += 100
         Loop
         Threading.Thread.Sleep(500)
-        Return If(File.Exists(Log), File.ReadAllLines(Log), New String() {})
+        Return If(File.Exists(Log), File.ReadAllLines(Log).OrderBy(Function(Line) Line).ToArray(), New String() {})
     End Function
 
     ''' <summary>Cleans up; a message box that the test did not ask for fails it.</summary>

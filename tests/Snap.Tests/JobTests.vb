@@ -19,7 +19,7 @@ Public Class JobTests
         Assert.Equal("21", Form.TextBox1.Text)
         Assert.Equal("37", Form.TextBox17.Text)
         Assert.Equal(Work.Folder, Form.Dir1.Path)
-        Assert.Equal({"a.asp", "b.htm"}, Form.File1Leggi.Items.Cast(Of String))
+        Assert.Equal({"a.asp", "b.htm", "c.txt"}, Form.File1Leggi.Items.Cast(Of String))
     End Sub
 
     <Fact>
@@ -80,6 +80,8 @@ Public Class JobTests
     <Fact>
     Public Sub ClickingAProjectListsItsFilesSelected()
         Dim Form = Work.Open("app.vbp", "Type=Exe" & vbCrLf & "Form=Main.frm" & vbCrLf & "Module=Tools; Tools.bas" & vbCrLf & "Class=Item; Item.cls" & vbCrLf)
+        Harness.Raise(Form.File1Leggi, "OnClick")
+        Assert.Empty(Form.File1.Items)
 
         Form.File1Leggi.SelectedIndex = 0
         Harness.Raise(Form.File1Leggi, "OnClick")
@@ -114,12 +116,15 @@ Public Class JobTests
     <Fact>
     Public Sub IndentWritesAndShowsACopyOfEachSelectedFile()
         Dim Form = Work.Open("a.html", "<tr>" & vbCrLf, "b.asp", "<td>" & vbCrLf, "c.asp", "<tr>" & vbCrLf)
-        Form.File1.Items.AddRange({"a.html", "b.asp", "c.asp"})
-        Form.File1.SetSelected(0, True)
-        Form.File1.SetSelected(1, True)
+        Form.File1.Items.AddRange({"a.html", "gone.asp", "b.asp", "c.asp"})
+        For Each Name As String In {"a.html", "gone.asp", "b.asp"}
+            Form.File1.SetSelected(Form.File1.Items.IndexOf(Name), True)
+        Next
 
-        Form.Button2.PerformClick()
+        Dim Seen = Work.Answer(DialogResult.OK, Sub() Form.Button2.PerformClick())
 
+        Assert.Contains("gone.asp", Assert.Single(Seen))
+        Assert.False(File.Exists(Path.Combine(Work.Folder, "gone.aspNEW.txt")))
         Assert.Equal({Space(12) & "<tr>"}, Work.Lines("a.htmlNEW.txt"))
         Assert.Equal({Space(16) & "<td>"}, Work.Lines("b.aspNEW.txt"))
         Assert.False(File.Exists(Path.Combine(Work.Folder, "c.aspNEW.txt")))
@@ -128,14 +133,18 @@ Public Class JobTests
 
     <Fact>
     Public Sub SecondMethodWritesAndShowsACopyOfEveryFile()
-        Dim Form = Work.Open("a.html", "<tr>" & vbCrLf, "b.asp", "Dim x" & vbCrLf)
-        Form.File1.Items.AddRange({"a.html", "b.asp"})
+        Dim Form = Work.Open("a.html", "<tr>" & vbCrLf, "b.asp", "Dim x" & vbCrLf,
+            "c.asp", Join({"<SCRIPT>", "x", "</SCRIPT>", "<p>"}, vbCrLf), "d.asp", "<script>" & vbCrLf & "var a;")
+        Form.File1.Items.AddRange({"a.html", "gone.asp", "b.asp", "c.asp", "d.asp"})
 
-        Harness.Raise(Form.Button4, "OnClick")
+        Dim Seen = Work.Answer(DialogResult.OK, Sub() Harness.Raise(Form.Button4, "OnClick"))
 
+        Assert.Contains("gone.asp", Assert.Single(Seen))
         Assert.Equal({" <tr>"}, Work.Lines("a.htmlNEW.txt"))
         Assert.Equal({Space(6) & "Dim x"}, Work.Lines("b.aspNEW.txt"))
-        Assert.Equal({Work.Folder & "\a.htmlNEW.txt", Work.Folder & "\b.aspNEW.txt"}, Work.NotepadGot(2))
+        Assert.Equal({Space(10) & "<SCRIPT>", Space(10) & "x", Space(10) & "</SCRIPT>", " <p>"}, Work.Lines("c.aspNEW.txt"))
+        Assert.Equal({Space(10) & "<script>", Space(10) & "var a;"}, Work.Lines("d.aspNEW.txt"))
+        Assert.Equal({"a.html", "b.asp", "c.asp", "d.asp"}.Select(Function(Name) Work.Folder & "\" & Name & "NEW.txt"), Work.NotepadGot(4))
     End Sub
 
     <Fact>
@@ -191,13 +200,14 @@ Public Class JobTests
 
     <Fact>
     Public Sub DoubleClickShowsTheFilesLog()
-        Dim Form = Work.Open("appoggio/abc.log", "done")
-        Form.File1.Items.Add("abc1.asp")
+        Dim Form = Work.Open("appoggio/abc.log", "done", "appoggio/makefil.log", "done")
+        Form.File1.Items.AddRange({"abc1.asp", "Makefile"})
         Form.File1.SetSelected(0, True)
+        Form.File1.SetSelected(1, True)
 
         Harness.Raise(Form.File1, "OnDoubleClick")
 
-        Assert.Equal({Work.Folder & "\appoggio\abc.log"}, Work.NotepadGot(1))
+        Assert.Equal({Work.Folder & "\appoggio\abc.log", Work.Folder & "\appoggio\makefil.log"}, Work.NotepadGot(2))
     End Sub
 
     <Fact>
