@@ -14,6 +14,7 @@ namespace Snap
 		private string URL;
 		private int Height;
 		private int Width;
+		private static readonly TimeSpan LoadTimeout = TimeSpan.FromSeconds(30);
 		public WebPageBitmap(string url,int width, int height)
 		{
 			URL = url;
@@ -38,9 +39,17 @@ namespace Snap
 				throw new ArgumentException("Only http and https web addresses can be loaded.");
 			}
 			MyBrowser.Navigate(address);
-			//wait until the page is done loading
+			//wait until the page is done loading, for LoadTimeout at most
+			DateTime giveUp = DateTime.Now + LoadTimeout;
 			while(MyBrowser.ReadyState !=  WebBrowserReadyState.Complete)
-			{Application.DoEvents();}
+			{
+				if (DateTime.Now > giveUp)
+				{
+					MyBrowser.Dispose();
+					throw new TimeoutException("The page did not finish loading.");
+				}
+				Application.DoEvents();
+			}
 		}//end of GetIt method
 
 		//this returns it
@@ -61,6 +70,7 @@ namespace Snap
 
 			Rectangle sr = new Rectangle(0, 0, twidth, theight);
 			gr.DrawImage(img, sr);
+			gr.Dispose();
 
 			try
 			{

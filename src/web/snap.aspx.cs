@@ -23,9 +23,12 @@ namespace Snap
 			{GetImage img = new GetImage(url,1024,768,320,240);
 				Bitmap b = img.GetBitmap();
 				b.Save(Response.OutputStream, ImageFormat.Jpeg); 
-				Response.ContentType = "image/jpeg";}
+				Response.ContentType = "image/jpeg";
+				b.Dispose();}
+			catch (ArgumentException)
+			{Response.StatusCode = 400;} //not an http or https address
 			catch
-			{} //does nothing!
+			{Response.StatusCode = 500;} //the page could not be loaded or drawn
 		}//end of page load
 	}//end of class 
 }//end of namespace 

@@ -1,9 +1,12 @@
 // Stand-in page engine for System.Windows.Forms.WebBrowser under Mono, which has no engine here.
-// Mono loads it when MONO_BROWSER_ENGINE=webkit. It really fetches the page that it is sent to
-// and raises the load events, so that the control's ReadyState reaches Complete; it lays out and
-// draws nothing of its own, so the control shows its plain background.
+// Mono loads it when MONO_BROWSER_ENGINE=webkit. It really fetches the page that it is sent to, in
+// the background as an engine does, and raises the load events on the control's thread, so that
+// the control's ReadyState reaches Complete; it lays out and draws nothing of its own, so the
+// control shows its plain background.
 using System;
 using System.Net;
+using System.Threading;
+using System.Windows.Forms;
 using Mono.WebBrowser;
 using Mono.WebBrowser.DOM;
 
@@ -12,9 +15,11 @@ namespace Mono.WebKit
 	public class WebBrowser : IWebBrowser, INavigation
 	{
 		bool initialized;
+		Control owner;
 
 		public bool Load (IntPtr handle, int width, int height)
 		{
+			owner = Control.FromHandle (handle);
 			initialized = true;
 			return true;
 		}
@@ -30,17 +35,26 @@ namespace Mono.WebKit
 			Go (url, LoadFlags.None);
 		}
 
-		// Fetches the page; one that cannot be fetched still ends its load, as an error page does.
+		// Fetches the page; one that cannot be fetched still ends its load, as an error page does,
+		// and one that does not answer keeps it loading.
 		public void Go (string url, LoadFlags flags)
 		{
 			LoadStarted?.Invoke (this, new LoadStartedEventArgs (url, ""));
-			try {
-				using (var client = new WebClient ())
-					client.DownloadData (url);
-			} catch (WebException) {
-			}
-			LoadCommited?.Invoke (this, new LoadCommitedEventArgs (url));
-			LoadFinished?.Invoke (this, new LoadFinishedEventArgs (url));
+			ThreadPool.QueueUserWorkItem (state => {
+				try {
+					using (var client = new WebClient ())
+						client.DownloadData (url);
+				} catch (WebException) {
+				}
+				try {
+					owner.BeginInvoke (new MethodInvoker (() => {
+						LoadCommited?.Invoke (this, new LoadCommitedEventArgs (url));
+						LoadFinished?.Invoke (this, new LoadFinishedEventArgs (url));
+					}));
+				} catch (InvalidOperationException) {
+					// the control was closed before the page answered
+				}
+			});
 		}
 
 		public void Shutdown () { }

@@ -55,11 +55,13 @@ public class SnapPageTests : IClassFixture<SnapPageTests.Host>
 				return;
 			}
 			Interlocked.Increment(ref PageRequests);
+			Pages.BeginGetContext(Answer, null);
+			if (context.Request.Url.AbsolutePath == "/never")
+				return; // a page that never finishes loading
 			byte[] page = Encoding.UTF8.GetBytes("<html><body><h1>Snap</h1></body></html>");
 			context.Response.ContentType = "text/html";
 			context.Response.OutputStream.Write(page, 0, page.Length);
 			context.Response.Close();
-			Pages.BeginGetContext(Answer, null);
 		}
 
 		static int FreePort()
@@ -102,6 +104,15 @@ public class SnapPageTests : IClassFixture<SnapPageTests.Host>
 	public void AnFtpAddressGetsNoImage()
 	{
 		HttpResponseMessage answer = Client.GetAsync(Site.Address + "?url=" + Uri.EscapeDataString("ftp://127.0.0.1/page.html")).Result;
+
+		Assert.NotEqual("image/jpeg", answer.Content.Headers.ContentType?.MediaType);
+		Assert.Empty(answer.Content.ReadAsByteArrayAsync().Result);
+	}
+
+	[Fact]
+	public void APageThatNeverFinishesLoadingGetsNoImage()
+	{
+		HttpResponseMessage answer = Client.GetAsync(Site.Address + "?url=" + Uri.EscapeDataString(Site.PageAddress + "never")).Result;
 
 		Assert.NotEqual("image/jpeg", answer.Content.Headers.ContentType?.MediaType);
 		Assert.Empty(answer.Content.ReadAsByteArrayAsync().Result);
