@@ -24,16 +24,11 @@ Partial Friend Class SnapOK
             ' The bar advances once per list item, selected or not, so it never reaches Max.
             Progress.Value = Progress.Value + 1
             Dim NumeroRiga As Long
-            Dim PosizioneStartCaptureY As Long
+            Dim PosizioneChiusura As Long
             Dim MultiRiga As Long
-
-            Dim PosizioneHashtable As Long
-            Dim TrovatoInfinita As Boolean
 
             NumeroRiga = 5
             k = 0
-            TrovatoInfinita = False
-            PosizioneHashtable = 0
             ' Unselected files are skipped before any file is opened.
             If Not File1.GetSelected(IndiceFile) Then
                 GoTo ProssimoFile
@@ -191,10 +186,10 @@ ProssimoElemento:
                             Else
                                 I = InStr(Stringa, "<")
                                 If I > 0 Then
-                                    PosizioneStartCaptureY = InStr(Stringa, ">")
+                                    PosizioneChiusura = InStr(Stringa, ">")
                                     ' A "<" with no ">" is treated as a tag that goes on to the
                                     ' next line and is indented from MultiRiga.
-                                    If PosizioneStartCaptureY > 0 Then
+                                    If PosizioneChiusura > 0 Then
                                         If Not TestNumeri.Checked Then
                                             PrintLine(2, VB.Space(Val(TextBox15.Text)) & Stringa)
                                         Else
@@ -215,9 +210,9 @@ ProssimoElemento:
                 GoTo ProssimoElemento
 fine1:
                 If Not TestNumeri.Checked Then
-                    PrintLine(2, VB.Space(Val(MultiRiga + 5)) & Stringa)
+                    PrintLine(2, VB.Space(MultiRiga + 5) & Stringa)
                 Else
-                    PrintLine(2, VB.Space(Val(MultiRiga + 5)) & Stringa & "  ..  (16)     ")
+                    PrintLine(2, VB.Space(MultiRiga + 5) & Stringa & "  ..  (16)     ")
                 End If
                 GoTo fine3
 fine2:
@@ -225,7 +220,7 @@ fine2:
                 ' after tab removal; it is dropped here.
                 If Len(Trim(Stringa)) > 0 Then
                     If Not TestNumeri.Checked Then
-                        PrintLine(2, VB.Space(Val(MultiRiga + 5)) & Stringa)
+                        PrintLine(2, VB.Space(MultiRiga + 5) & Stringa)
                     Else
                         PrintLine(2, VB.Space(MultiRiga + 5) & Stringa & "  ..  (17)      ")
                     End If

@@ -25,9 +25,8 @@ Partial Friend Class SnapOK
 				''Prima leva due caratteri quindi trova il file
 				If Dir(Dir1.Path & "\appoggio\" & Stringa) <> "" Then
 					If FileLen(Dir1.Path & "\appoggio\" & Stringa) > 0 Then
-						' Quotes keep paths with spaces intact; style 1 shows Notepad normally
-						' with focus.
-						Shell("Notepad.exe """ & Dir1.Path & "\appoggio\" & Stringa & """", 1)
+						' Quotes keep paths with spaces intact.
+						Shell("Notepad.exe """ & Dir1.Path & "\appoggio\" & Stringa & """", AppWinStyle.NormalFocus)
 					Else
 						MsgBox("File vuoto", MsgBoxStyle.Information)
 					End If
@@ -39,7 +38,7 @@ Partial Friend Class SnapOK
 					''se non trova nulla prova a togliere un carattere 
 					If Dir(Dir1.Path & "\appoggio\" & Stringa) <> "" Then
 						If FileLen(Dir1.Path & "\appoggio\" & Stringa) > 0 Then
-							Shell("Notepad.exe """ & Dir1.Path & "\appoggio\" & Stringa & """", 1)
+							Shell("Notepad.exe """ & Dir1.Path & "\appoggio\" & Stringa & """", AppWinStyle.NormalFocus)
 						Else
 							MsgBox("File vuoto", MsgBoxStyle.Information)
 						End If
@@ -49,7 +48,7 @@ Partial Friend Class SnapOK
 				If Trovato = False Then
 					If Dir(Dir1.Path & "\appoggio\" & Stringa) <> "" Then
 						If FileLen(Dir1.Path & "\appoggio\" & Stringa) > 0 Then
-							Shell("Notepad.exe """ & Dir1.Path & "\appoggio\" & Stringa & """", 1)
+							Shell("Notepad.exe """ & Dir1.Path & "\appoggio\" & Stringa & """", AppWinStyle.NormalFocus)
 						End If
 						Trovato = True
 					End If

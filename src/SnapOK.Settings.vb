@@ -67,8 +67,8 @@ Partial Class SnapOK
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim Risposta As Long = MsgBox("Sei sicuro di voler ripristinare i dati di stampa di default?", MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "Ripristino in corso")
-        ' 6 is MsgBoxResult.Yes; answering No leaves every field unchanged.
-        If Risposta = 6 Then
+        ' Answering No leaves every field unchanged.
+        If Risposta = MsgBoxResult.Yes Then
             ' Each box's Tag holds its default value.
             TextBox1.Text = TextBox1.Tag
             TextBox2.Text = TextBox2.Tag
