@@ -60,16 +60,14 @@ namespace Snap
 			Rectangle DrawRect = new Rectangle(0, 0, Width, Height);
 			MyBrowser.DrawToBitmap(bmp,DrawRect);
 			
-			System.Drawing.Image img = (System.Drawing.Image)bmp;
-			
-			Bitmap bmp2 = new Bitmap(twidth, theight, img.PixelFormat);
+			Bitmap bmp2 = new Bitmap(twidth, theight, bmp.PixelFormat);
 			Graphics gr = Graphics.FromImage(bmp2);
 			gr.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighSpeed;
 			gr.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighSpeed;
 			gr.InterpolationMode=System.Drawing.Drawing2D.InterpolationMode.HighQualityBilinear;
 
 			Rectangle sr = new Rectangle(0, 0, twidth, theight);
-			gr.DrawImage(img, sr);
+			gr.DrawImage(bmp, sr);
 			gr.Dispose();
 
 			try
@@ -81,8 +79,7 @@ namespace Snap
 			finally 
 			{
 				//dispose!
-				img.Dispose();
-				img = null;
+				bmp.Dispose();
 				MyBrowser.Dispose();
 				MyBrowser = null;}
 		}
